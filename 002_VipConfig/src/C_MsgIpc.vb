@@ -17,7 +17,7 @@ Public Class C_MsgIpc
     Public Sub InterPDataSend(ByVal Cmd As Long, ByVal Texte As String)
 
         ' When not connected, the message is dropped with no error and no retry.
-        If _WinSockIpc.State = CSSocketState.Connected Then
+        If _WinSockIpc.State = SocketState.Connected Then
             ' The frame is TTTT, then NN, then the text, with no SSSS field written. TTTT counts
             ' itself and NN, in characters. For example, Cmd 7 with "COM1,1,0" gives "0014" + "07"
             ' + "COM1,1,0". Text of 9994 characters or more, or a Cmd outside 0 to 99, widens the

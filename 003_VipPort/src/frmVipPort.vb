@@ -67,13 +67,13 @@ Public Class frmVipPort
         ' Sockets are disconnected only when connected. The virtual port is deleted when it
         ' exists.
         If Not IsNothing(WinSockIpc) Then
-            If WinSockIpc.State = CSSocketState.Connected Then
+            If WinSockIpc.State = SocketState.Connected Then
                 WinSockIpc.Disconnect()
                 WinSockIpc.Close()
             End If
         End If
         If Not IsNothing(WinSock) Then
-            If WinSock.State = CSSocketState.Connected Then
+            If WinSock.State = SocketState.Connected Then
                 WinSock.Disconnect()
                 WinSock.Close()
             End If
@@ -208,7 +208,7 @@ Public Class frmVipPort
             VipPort.bRing = True
 
             If Not IsNothing(WinSock) Then
-                If WinSock.State = CSSocketState.Connected Then
+                If WinSock.State = SocketState.Connected Then
                     WinSock.Disconnect()
                 End If
             End If
@@ -328,7 +328,7 @@ Public Class frmVipPort
             Exit Sub
         End If
 
-        If WinSock.State = CSSocketState.Connected Then
+        If WinSock.State = SocketState.Connected Then
 
             If VipPort.Config.Protocol = 0 Then
                 Dim i As Integer
@@ -388,7 +388,7 @@ Public Class frmVipPort
 
         Dim dwLongData As Long = TabDataRec.Length
 
-        If (WinSock.State = CSSocketState.Connected) And (dwLongData > 0) Then
+        If (WinSock.State = SocketState.Connected) And (dwLongData > 0) Then
 
             If VipPort.Config.Protocol = 0 Then
                 For I As Long = 0 To dwLongData - 1
@@ -636,7 +636,7 @@ Public Class frmVipPort
 
         ' Telnet replies are sent only while the server has not suspended the flow and the last
         ' send has completed.
-        If (WinSock.State = CSSocketState.Connected) And (VipPortGlobal.mvarbSuspend = False) And (VipPortGlobal.mvarSendSocketOk = True) Then
+        If (WinSock.State = SocketState.Connected) And (VipPortGlobal.mvarbSuspend = False) And (VipPortGlobal.mvarSendSocketOk = True) Then
             tab(0) = 255
             tab(1) = Cmd
             tab(2) = Opt
@@ -1160,7 +1160,7 @@ Public Class frmVipPort
             Exit Sub
         End If
 
-        If WinSock.State = CSSocketState.Connected Then
+        If WinSock.State = SocketState.Connected Then
             WinSock.Send(Buff)
         End If
 
@@ -1235,7 +1235,7 @@ Public Class frmVipPort
 
     Public Sub InterPDataSend(ByVal Cmd As Integer, ByVal Texte As String)
         'Envoi du message si client connecté)
-        If WinSockIpc.State = CSSocketState.Connected Then
+        If WinSockIpc.State = SocketState.Connected Then
             ' The frame starts with a 4-digit total length that counts itself and the 2-digit
             ' command. Example: "1,3,1" goes out as "0011" & "00" & "1,3,1", 11 characters.
             WinSockIpc.Send(Format(Texte.Length + 4 + 2, "0000") & Format(Cmd, "00") & Texte)
