@@ -50,4 +50,18 @@ Public Class C_Version
 
     End Sub
 
+    ''' <summary>
+    ''' VipConfig's name for reading the version line.
+    ''' </summary>
+    Public Sub SetVersion(ByVal LineArg As String)
+        GetVersion(LineArg)
+    End Sub
+
+    ''' <summary>
+    ''' The version as the text of the first line of ConfigIp.ini, for example "3.0.3".
+    ''' </summary>
+    Public Function GetVersion() As String
+        Return _Majeur & "." & _Mineur & "." & _Build
+    End Function
+
 End Class

@@ -87,6 +87,7 @@ Partial Friend Class frmSaisie
 					_SerialPort.Config.bLogin = Chk_bLogin.Checked
 					_SerialPort.Config.Login = Txt_Login.Text
 					_SerialPort.Config.Password = Txt_Password.Text
+					_Sauve = True
 
 				Else
 					Beep()
