@@ -1,12 +1,13 @@
 ' STAND-IN: the network serial server is a device that cannot be had here. This console program
 ' plays it on 127.0.0.1, wired as a loopback plug (what it receives on the serial side comes back;
 ' DTR drives DSR and DCD, RTS drives CTS):
-'   port 23          sends a banner holding SERVERCOM, as the server's Telnet login does;
+'   <banner port>    sends a banner holding SERVERCOM, as the server's Telnet login does (23 by
+'                    default, 0 for none);
 '   <telnet port>    Telnet with the com port control option (RFC 2217): asks for the option,
 '                    answers the signature request with <signature> and every SET command with
 '                    the server's reply code, prints each command it gets;
 '   <raw port>       raw data, sent back as it comes.
-' Usage: SerialServer.exe <telnet port> <raw port> [signature]
+' Usage: SerialServer.exe <telnet port> <raw port> [signature] [banner port]
 Module SerialServer
 
     Private Const IAC As Byte = 255
@@ -20,14 +21,15 @@ Module SerialServer
 
     Sub Main(ByVal args() As String)
         If args.Length < 2 Then
-            Console.WriteLine("Usage: SerialServer.exe <telnet port> <raw port> [signature]")
+            Console.WriteLine("Usage: SerialServer.exe <telnet port> <raw port> [signature] [banner port]")
             Environment.Exit(2)
         End If
         If args.Length > 2 Then Signature = args(2)
-        Serve(23, AddressOf Banner)
+        Dim bannerPort As Integer = If(args.Length > 3, CInt(args(3)), 23)
+        If bannerPort <> 0 Then Serve(bannerPort, AddressOf Banner)
         Serve(CInt(args(0)), AddressOf Telnet)
         Serve(CInt(args(1)), AddressOf Raw)
-        Console.WriteLine("Serial server stand-in on 127.0.0.1: banner 23, telnet " & args(0) & ", raw " & args(1))
+        Console.WriteLine("Serial server stand-in on 127.0.0.1: banner " & bannerPort & ", telnet " & args(0) & ", raw " & args(1))
         Thread.Sleep(Timeout.Infinite)
     End Sub
 
