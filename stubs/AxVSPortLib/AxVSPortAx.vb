@@ -26,6 +26,7 @@ Public Class AxVSPortAx
     ' Levels the program sets on the input lines, as the COM application would see them.
     Public CTS, DSR, DCD, RING As Boolean
 
+    Private m_Port As String
     Private m_Listener As Socket
     Private m_Client As Socket
     Private ReadOnly m_In As New List(Of Byte)
@@ -48,7 +49,7 @@ Public Class AxVSPortAx
             listener.Bind(New IPEndPoint(IPAddress.Loopback, TcpPort(name)))
             listener.Listen(1)
             m_Listener = listener
-            Me.Name = name
+            m_Port = name
             listener.BeginAccept(AddressOf OnAccept, listener)
             Return True
         Catch
@@ -57,7 +58,7 @@ Public Class AxVSPortAx
     End Function
 
     Public Function Attach(ByVal name As String) As Boolean
-        Return IsCreated AndAlso Me.Name = name
+        Return IsCreated AndAlso m_Port = name
     End Function
 
     Public Sub Delete()

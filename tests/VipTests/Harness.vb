@@ -156,10 +156,16 @@ Public Module Harness
     End Function
 
     ''' <summary>
-    ''' True once the peer has closed the connection.
+    ''' True once the peer has closed the connection; what is still to read is dropped.
     ''' </summary>
     Public Function PeerClosed(ByVal sock As Socket, Optional ByVal ms As Integer = 5000) As Boolean
-        Return WaitFor(Function() sock.Poll(0, SelectMode.SelectRead) AndAlso sock.Available = 0, ms)
+        Dim buffer(4095) As Byte
+        Return WaitFor(Function()
+                           While sock.Poll(0, SelectMode.SelectRead)
+                               If sock.Receive(buffer) = 0 Then Return True
+                           End While
+                           Return False
+                       End Function, ms)
     End Function
 
 End Module
