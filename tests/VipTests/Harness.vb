@@ -64,6 +64,8 @@ Public Module Harness
     End Sub
 
     Public Sub Same(ByVal expected As Object, ByVal actual As Object, ByVal what As String)
+        If TypeOf expected Is String() Then expected = String.Join(" | ", CType(expected, String()))
+        If TypeOf actual Is String() Then actual = String.Join(" | ", CType(actual, String()))
         If Not Equals(expected, actual) Then Throw New Exception(what & ": expected [" & CStr(expected) & "], got [" & CStr(actual) & "]")
     End Sub
 
