@@ -1,0 +1,37 @@
+Imports Microsoft.Win32
+
+''' <summary>
+''' VipService: StartVipApp's start and stop, as mono-service runs them.
+''' </summary>
+Public Class VipServiceTests
+
+    Private Class Service
+        Inherits VipService.StartVipApp
+
+        Public Sub Start()
+            OnStart(New String() {})
+        End Sub
+
+        Public Sub [Stop]()
+            OnStop()
+        End Sub
+    End Class
+
+    <Test()>
+    Public Sub StartSetsTheFlagAndStartsVipApp()
+        Const KeyName As String = "SYSTEM\CurrentControlSet\Services\VipService"
+        Registry.LocalMachine.CreateSubKey(KeyName).SetValue("Type", 16)
+        WriteIni()
+        Dim service As New Service
+        Try
+            service.Start()
+            Same(272, CInt(Registry.LocalMachine.OpenSubKey(KeyName).GetValue("Type")), "bit 256 set")
+            Check(WaitFor(Function() Listens(954), 15000), "VipApp started from the service's folder")
+            service.Stop()
+            Check(WaitFor(Function() Not Listens(954), 10000), "stopping closes it")
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree(KeyName)
+        End Try
+    End Sub
+
+End Class
