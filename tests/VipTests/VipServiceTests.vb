@@ -8,11 +8,11 @@ Public Class VipServiceTests
     Private Class Service
         Inherits VipService.StartVipApp
 
-        Public Sub Start()
+        Public Sub StartService()
             OnStart(New String() {})
         End Sub
 
-        Public Sub [Stop]()
+        Public Sub StopService()
             OnStop()
         End Sub
     End Class
@@ -24,10 +24,10 @@ Public Class VipServiceTests
         WriteIni()
         Dim service As New Service
         Try
-            service.Start()
+            service.StartService()
             Same(272, CInt(Registry.LocalMachine.OpenSubKey(KeyName).GetValue("Type")), "bit 256 set")
             Check(WaitFor(Function() Listens(954), 15000), "VipApp started from the service's folder")
-            service.Stop()
+            service.StopService()
             Check(WaitFor(Function() Not Listens(954), 10000), "stopping closes it")
         Finally
             Registry.LocalMachine.DeleteSubKeyTree(KeyName)
