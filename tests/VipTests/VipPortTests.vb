@@ -165,6 +165,14 @@ Public Class VipPortTests
         Return server
     End Function
 
+    Private Function VerifiedSession(ByVal com As Integer, ByRef app As Socket) As Socket
+        Dim server As Socket = StartWithServer(com, app)
+        Send(server, Bytes(255, 253, 44, 255, 250, 44, 100) & "ALLANOR" & Bytes(255, 240))
+        Check(WaitFor(Function() VipPortGlobal.mvarVerif), "session verified")
+        ReadUntil(server, Nothing, 200)
+        Return server
+    End Function
+
     <Test()>
     Public Sub TelnetOptionsAndSplitSignature()
         Dim app As Socket = Nothing
@@ -188,10 +196,7 @@ Public Class VipPortTests
     <Test()>
     Public Sub TelnetDataAndModemState()
         Dim app As Socket = Nothing
-        Dim server As Socket = StartWithServer(20, app)
-        Send(server, Bytes(255, 253, 44, 255, 250, 44, 100) & "ALLANOR" & Bytes(255, 240))
-        Check(WaitFor(Function() VipPortGlobal.mvarVerif), "session verified")
-        ReadUntil(server, Nothing, 200)
+        Dim server As Socket = VerifiedSession(20, app)
         Send(server, "x" & Bytes(255, 255) & "y")
         Same("x" & ChrW(255) & "y", ReadUntil(app, "y"), "doubled 255 from the server is one byte")
         Send(app, "a" & ChrW(255) & "b")
@@ -215,10 +220,7 @@ Public Class VipPortTests
     <Test()>
     Public Sub HandflowMapping()
         Dim app As Socket = Nothing
-        Dim server As Socket = StartWithServer(21, app)
-        Send(server, Bytes(255, 253, 44, 255, 250, 44, 100) & "ALLANOR" & Bytes(255, 240))
-        Check(WaitFor(Function() VipPortGlobal.mvarVerif), "session verified")
-        ReadUntil(server, Nothing, 200)
+        Dim server As Socket = VerifiedSession(21, app)
         Dim cases As Integer()() = {
             New Integer() {&H8, &H80, 3},
             New Integer() {0, &H1, 2, 14},
