@@ -113,8 +113,8 @@ Public Class C_ASyncSocket
                  If sock IsNot m_Socket Then Return
                  m_State = SocketState.Connected
                  RaiseEvent Connected(Me, EventArgs.Empty)
-                 BeginReceive()
              End Sub)
+        Receive(sock)
     End Sub
 
     Private Sub OnConnectFailed(ByVal sock As Socket, ByVal ex As Exception)
@@ -131,7 +131,10 @@ Public Class C_ASyncSocket
     ''' Each read is raised as DataArrival; the peer closing raises Closed.
     ''' </summary>
     Public Sub BeginReceive()
-        Dim sock As Socket = m_Socket
+        Receive(m_Socket)
+    End Sub
+
+    Private Sub Receive(ByVal sock As Socket)
         Dim buffer(8191) As Byte
         Try
             sock.BeginReceive(buffer, 0, buffer.Length, SocketFlags.None, Sub(ar) OnReceive(ar, sock, buffer), Nothing)
@@ -153,10 +156,9 @@ Public Class C_ASyncSocket
         Dim data(count - 1) As Byte
         Array.Copy(buffer, data, count)
         Post(Sub()
-                 If sock IsNot m_Socket Then Return
-                 RaiseEvent DataArrival(Me, data)
-                 If sock Is m_Socket Then BeginReceive()
+                 If sock Is m_Socket Then RaiseEvent DataArrival(Me, data)
              End Sub)
+        Receive(sock)
     End Sub
 
     Private Sub PeerClosed(ByVal sock As Socket)

@@ -18,7 +18,6 @@ Public Class AxVSPortAx
 
     Public Property OcxState As AxHost.State
     Public Property DeleteOnExit As Boolean
-    Public Property StrictBaudrate As Boolean
     Public Property Baudrate As Integer = 9600
     Public Property Databits As Integer = 8
     Public Property Parity As Integer = 0
@@ -26,6 +25,7 @@ Public Class AxVSPortAx
     ' Levels the program sets on the input lines, as the COM application would see them.
     Public CTS, DSR, DCD, RING As Boolean
 
+    Private m_StrictBaudrate As Boolean
     Private m_Port As String
     Private m_Listener As Socket
     Private m_Client As Socket
@@ -37,7 +37,7 @@ Public Class AxVSPortAx
     Public Sub EndInit() Implements ISupportInitialize.EndInit
     End Sub
 
-    Public Shared Function TcpPort(ByVal name As String) As Integer
+    Private Shared Function TcpPort(ByVal name As String) As Integer
         Dim base As String = Environment.GetEnvironmentVariable("VSPORT_TCP_BASE")
         Return CInt(If(String.IsNullOrEmpty(base), "20000", base)) + CInt(Mid(name, 4))
     End Function
@@ -91,7 +91,7 @@ Public Class AxVSPortAx
     End Sub
 
     Public Sub SetStrictBaudrate(ByVal strict As Boolean)
-        StrictBaudrate = strict
+        m_StrictBaudrate = strict
     End Sub
 
     Public Sub SetCTS(ByVal level As Boolean)

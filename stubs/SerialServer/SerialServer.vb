@@ -5,7 +5,7 @@
 '                    default, 0 for none);
 '   <telnet port>    Telnet with the com port control option (RFC 2217): asks for the option,
 '                    answers the signature request with <signature> and every SET command with
-'                    the server's reply code, prints each command it gets;
+'                    the server's reply code, keeps the line settings, prints each command;
 '   <raw port>       raw data, sent back as it comes.
 ' Usage: SerialServer.exe <telnet port> <raw port> [signature] [banner port]
 Module SerialServer
@@ -82,6 +82,7 @@ Module SerialServer
         Dim verb As Byte
         Dim dtr, rts As Boolean
         Dim modemMask As Integer = 255
+        Dim line As New Dictionary(Of Integer, Byte())
 
         client.Send(New Byte() {IAC, 253, COMPORT})
         Dim n As Integer = client.Receive(buffer)
@@ -138,7 +139,11 @@ Module SerialServer
                                     Case 11
                                         If value.Length > 0 Then modemMask = value(0)
                                         Reply(client, 111, value)
-                                    Case 1 To 4, 10, 12
+                                    Case 1 To 4
+                                        ' A value of zeros asks for the current setting.
+                                        If value.Any(Function(v) v <> 0) Then line(op) = value
+                                        Reply(client, CByte(100 + op), If(line.ContainsKey(op), line(op), value))
+                                    Case 10, 12
                                         Reply(client, CByte(100 + op), value)
                                 End Select
                             End If

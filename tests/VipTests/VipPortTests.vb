@@ -133,9 +133,9 @@ Public Class VipPortTests
         Dim traffic As String = ""
         For i As Integer = 1 To 3
             Send(app, "t")
-            traffic &= ReadUntil(Ipc, Nothing, 40)
+            traffic &= ReadUntil(Ipc, Nothing, 20)
         Next
-        traffic &= ReadUntil(Ipc, Nothing, 60)
+        traffic &= ReadUntil(Ipc, Nothing, 50)
         Same(1, traffic.Split({Frame("24,17,1")}, StringSplitOptions.None).Length - 1, "traffic events in one period")
         Form.Close()
     End Sub
