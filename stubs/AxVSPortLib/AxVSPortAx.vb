@@ -25,7 +25,6 @@ Public Class AxVSPortAx
     ' Levels the program sets on the input lines, as the COM application would see them.
     Public CTS, DSR, DCD, RING As Boolean
 
-    Private m_StrictBaudrate As Boolean
     Private m_Port As String
     Private m_Listener As Socket
     Private m_Client As Socket
@@ -90,8 +89,10 @@ Public Class AxVSPortAx
         End SyncLock
     End Sub
 
+    ''' <summary>
+    ''' The stand-in has no wire to pace, so it takes any baud rate either way.
+    ''' </summary>
     Public Sub SetStrictBaudrate(ByVal strict As Boolean)
-        m_StrictBaudrate = strict
     End Sub
 
     Public Sub SetCTS(ByVal level As Boolean)
