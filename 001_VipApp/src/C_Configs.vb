@@ -96,10 +96,8 @@ Public Class C_Configs
                 For Indice = 8 To vArg.Length - 1
 
                     vConfig = New C_Config
-                    ' The result is ignored, so a line with the wrong field count, including a
-                    ' blank one, is still added with only Argument set.
-                    vConfig.Charge(vArg(Indice))
-                    Me.Add(vConfig)
+                    ' A line with the wrong field count, including a blank one, is left out.
+                    If vConfig.Charge(vArg(Indice)) Then Me.Add(vConfig)
                 Next Indice
                 Charge = True
             End If

@@ -149,8 +149,16 @@ Public Class frmVipServ
 
         If Not WinSockPortIpc Is Nothing Then
             If WinSockPortIpc.State = SocketState.Connected Then WinSockPortIpc.Disconnect()
+            ' A listener is never Connected, so it is closed here, as are the client listener and
+            ' the sockets it and the port listener accepted.
+            WinSockPortIpc.Close()
             WinSockPortIpc = Nothing
         End If
+        If Not WinSockClientIpc Is Nothing Then WinSockClientIpc.Close()
+        If Not AcceptedWinSockClient Is Nothing Then AcceptedWinSockClient.Close()
+        For Each pSocket As C_ASyncSocket In VPortList.Keys.ToList()
+            pSocket.Close()
+        Next
 
     End Sub
 
@@ -194,11 +202,11 @@ Public Class frmVipServ
     End Sub
 
     ''' <summary>
-    ''' A new client replaces the reference to the previous accepted socket, and that socket is not
-    ''' closed here.
+    ''' A new client replaces the previous one, whose socket is closed here.
     ''' </summary>
     Private Sub WinSockClientIpc_Accepted(ByVal sender As Object, ByVal Request As AcceptRequest) Handles WinSockClientIpc.Accepted
 
+        If Not AcceptedWinSockClient Is Nothing Then AcceptedWinSockClient.Close()
         AcceptedWinSockClient = New C_ASyncSocket(Me, Request, False)
         AcceptedWinSockClient.AlwaysRaiseClose = True
 
@@ -216,9 +224,12 @@ Public Class frmVipServ
     End Sub
 
     Private Sub WinSockClientIpc_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles WinSockClientIpc.Closed
-        LblClient.Text = "Client off"
-        bClientOn = False
-        AcceptedWinSockClient.Close()
+        CType(sender, C_ASyncSocket).Close()
+        ' A client that was already replaced leaves the current one on.
+        If sender Is AcceptedWinSockClient Then
+            LblClient.Text = "Client off"
+            bClientOn = False
+        End If
 
     End Sub
 

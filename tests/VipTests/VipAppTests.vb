@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports VipApp
 
@@ -16,18 +15,6 @@ Public Class VipAppTests
         Return form
     End Function
 
-    ''' <summary>
-    ''' The program ends after its window; here the listeners it leaves open are closed by hand.
-    ''' </summary>
-    Private Sub CloseApp(ByVal form As frmVipServ)
-        Dim listeners As List(Of C_ASyncSocket) = {"_WinSockPortIpc", "_WinSockClientIpc"}.Select(
-            Function(n) CType(GetType(frmVipServ).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), C_ASyncSocket)).ToList()
-        form.Close()
-        For Each listener As C_ASyncSocket In listeners
-            If listener IsNot Nothing Then listener.Close()
-        Next
-    End Sub
-
     <Test()>
     Public Sub StartListensAndStartsAHelperPerPortLine()
         WriteIni(HelperLine)
@@ -39,7 +26,7 @@ Public Class VipAppTests
             Check(WaitFor(Function() Find(Of ListBox)(form, "LstVPort").Items.Count = 1, 20000), "no helper connected")
             Check(Listens(ComBase + 11), "the helper's virtual port")
         Finally
-            CloseApp(form)
+            form.Close()
         End Try
     End Sub
 
@@ -58,7 +45,7 @@ Public Class VipAppTests
             Same("Port déconnecté", Find(Of Label)(form, "LblInfo").Text, "status")
             second.Close()
         Finally
-            CloseApp(form)
+            form.Close()
         End Try
     End Sub
 
@@ -84,11 +71,17 @@ Public Class VipAppTests
             ReadUntil(helper, Nothing, 300)
             Send(helper, "0011000,1,1")
             Same("0011000,1,1", ReadUntil(client, "0011000,1,1"), "events on turns the client on")
+            Dim newer As Socket = Connect(954)
+            ReadUntil(newer, Nothing, 300)
             client.Close()
+            ReadUntil(newer, Nothing, 300)
+            Send(helper, "0011000,1,1")
+            Same("0011000,1,1", ReadUntil(newer, "0011000,1,1"), "the older client leaving keeps the newer one on")
+            newer.Close()
             Check(WaitFor(Function() Find(Of Label)(form, "LblClient").Text = "Client off"), "client off")
             helper.Close()
         Finally
-            CloseApp(form)
+            form.Close()
         End Try
     End Sub
 
@@ -97,7 +90,7 @@ Public Class VipAppTests
         WriteIni(HelperLine)
         Dim form As frmVipServ = StartApp()
         Check(WaitFor(Function() Find(Of ListBox)(form, "LstVPort").Items.Count = 1, 20000), "no helper connected")
-        CloseApp(form)
+        form.Close()
         Check(WaitFor(Function() Not Listens(ComBase + 11), 10000), "the helper still runs")
     End Sub
 
@@ -123,7 +116,7 @@ Public Class VipAppTests
             client.Close()
             helper.Close()
         Finally
-            CloseApp(form)
+            form.Close()
         End Try
     End Sub
 
@@ -132,19 +125,17 @@ Public Class VipAppTests
         IO.File.WriteAllLines(IniPath(), {"3.0.3", "1", "0", "Log.txt", "0", "0", "256", "954",
             "Port A,COM3,10.0.0.5,4001,1,1,user,secret,255,16,1,0,1,0,0,1,0",
             "Port B,COM4,10.0.0.6,4002,0,0,,,0,0,0,1,0,1,1,0,1,7",
-            "too,few,fields"})
+            "too,few,fields", ""})
         Dim configs As New C_Configs
         Check(configs.Charge(), "a full file loads")
         Check(configs.bEvent And Not configs.bWriteEvent, "event flags")
         Same("Log.txt", configs.FicLogName, "log file name")
-        Same(3, configs.Count, "every port line is listed")
+        Same(2, configs.Count, "lines with the wrong field count are left out")
         Dim a As C_Config = configs(0)
         Same("COM3|10.0.0.5|4001|1|user|secret|255|16", String.Join("|", a.Name, a.IP, a.PrtNum, a.Protocol, a.Login, a.Password, a.ModemStateMask, a.LineStateMask), "17 fields")
         Check(a.bLogin And a.StrictBaudRate And a.ForceDCD And a.ReconnectAuto And Not a.ForceDSR And Not a.NoDelay, "flags")
         Same(7, configs(1).Index, "the 18th field is the index")
         Check(configs(1).Login Is Nothing, "no login read when its flag is 0")
-        Check(Not New C_Config().Charge("too,few,fields"), "a wrong field count is refused")
-        Same("too,few,fields", configs(2).Argument, "its line is kept")
 
         IO.File.WriteAllLines(IniPath(), {"3.0.3", "1", "1", "Log.txt", "0", "0", "256"})
         Check(Not configs.Charge(), "a file under 8 lines")
