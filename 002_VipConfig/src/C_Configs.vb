@@ -122,10 +122,8 @@ Public Class C_Configs
 
                 For indx = 8 To c_lignes.Length - 1
                     config = New C_Config
-                    ' The result is not checked, so a line with the wrong field count is still
-                    ' added, with its unparsed fields at their defaults.
-                    config.Charge(c_lignes(indx))
-                    Me.Add(config)
+                    ' A line with the wrong field count, including a blank one, is left out.
+                    If config.Charge(c_lignes(indx)) Then Me.Add(config)
                 Next
                 bResult = True
             End If

@@ -769,7 +769,7 @@ Partial Friend Class frmSaisie
 		'
 		Me.Btn_Ok.BackColor = System.Drawing.SystemColors.Control
 		Me.Btn_Ok.Cursor = System.Windows.Forms.Cursors.Default
-		Me.Btn_Ok.DialogResult = System.Windows.Forms.DialogResult.OK
+		Me.Btn_Ok.DialogResult = System.Windows.Forms.DialogResult.None
 		Me.Btn_Ok.FlatStyle = System.Windows.Forms.FlatStyle.System
 		Me.Btn_Ok.ForeColor = System.Drawing.SystemColors.ControlText
 		Me.Btn_Ok.Location = New System.Drawing.Point(181, 380)

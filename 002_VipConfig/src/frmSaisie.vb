@@ -68,7 +68,7 @@ Partial Friend Class frmSaisie
 		If IsIP(Trim(Txt_Ip.Text)) Then
 			If IsNumeric(Txt_Port.Text) Then
 				' MaxLength 5 on Txt_Port lets values up to 99999 reach this test.
-				If Val(Txt_Port.Text) < 65536 Then
+				If Val(Txt_Port.Text) > 0 And Val(Txt_Port.Text) < 65536 Then
 
 					'On sauvegarde l'objet Serial dans la variable
 					_SerialPort.Config.Description = Txt_Description.Text
@@ -88,6 +88,8 @@ Partial Friend Class frmSaisie
 					_SerialPort.Config.Login = Txt_Login.Text
 					_SerialPort.Config.Password = Txt_Password.Text
 					_Sauve = True
+					' Only a good entry closes the dialog; a refused one stays open to be mended.
+					Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
 				Else
 					Beep()
@@ -105,6 +107,7 @@ Partial Friend Class frmSaisie
 
 	Private Sub Btn_Ping_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Btn_Ping.Click
 		If Ping(Trim(Txt_Ip.Text)) Then
+			If Not WinSock Is Nothing Then WinSock.Close()
 			WinSock = New C_ASyncSocket(Me)
 			WinSock.AlwaysRaiseClose = True
 			' The banner check always connects to port 23, not to the port typed in Txt_Port.
@@ -280,7 +283,14 @@ Partial Friend Class frmSaisie
 		PingTimeOut = 120
 		' The echo reply is awaited for at most 120 ms, with a 32-byte payload. A slower host
 		' counts as unreachable, and the TCP check is skipped.
-		RPing = SSend.Send(AdresseIP, PingTimeOut, BSend, POptions)
+		' An empty or unknown address counts as unreachable too.
+		Try
+			RPing = SSend.Send(AdresseIP, PingTimeOut, BSend, POptions)
+		Catch
+			Exit Function
+		Finally
+			SSend.Dispose()
+		End Try
 
 		If RPing.Status = System.Net.NetworkInformation.IPStatus.Success Then
 			Ping = True

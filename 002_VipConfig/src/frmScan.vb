@@ -24,6 +24,7 @@ Public Class frmScan
 
         '' On fait une boucle qui va essayer de faire un PING sur chaque adresse
         ' et si le ping est ok, on essaye de se connecter dessus
+        PingWinsock.ForEach(Sub(sock) sock.Close())
         PingWinsock.Clear()
 
         ' Only the last octet varies, and Nup_S4, Nup_S3 and Nup_S2 fix the first three. An equal
@@ -40,8 +41,10 @@ Public Class frmScan
                     '' on essaye de se connecter dessus
                     WinSock = New C_ASyncSocket(Me)
                     WinSock.AlwaysRaiseClose = True
-                    ' Reassigning the WithEvents field detaches the previous socket's handler, so
-                    ' the sleep and DoEvents give its reply time to be handled first.
+                    ' Each socket keeps its own handler, so a reply that comes after the next
+                    ' address is tried is still handled. The sleep and DoEvents pace the scan.
+                    PingWinsock.Add(WinSock)
+                    AddHandler WinSock.DataArrival, AddressOf WinSock_DataArrival
                     WinSock.Connect(Trim(sIP + "." + IntLoop.ToString), 23)
                     System.Threading.Thread.Sleep(250)
                     Application.DoEvents()
@@ -72,6 +75,7 @@ Public Class frmScan
         buffer = System.Text.Encoding.ASCII.GetBytes(data)
         timeOut = 120
         reply = pingSender.Send(AdresseIP, timeOut, buffer, options)
+        pingSender.Dispose()
 
         If reply.Status = System.Net.NetworkInformation.IPStatus.Success Then
             ypresent = True
@@ -79,7 +83,8 @@ Public Class frmScan
         Ping = ypresent
     End Function
 
-    Private Sub WinSock_DataArrival(ByVal sender As Object, ByVal data() As Byte) Handles WinSock.DataArrival
+    Private Sub WinSock_DataArrival(ByVal sender As Object, ByVal data() As Byte)
+        Dim PingSock As C_ASyncSocket = CType(sender, C_ASyncSocket)
         Dim Req() As Byte = New Byte(3) {}
         ' Decoded with the system default code page and upper-cased, so the banner match ignores
         ' case.
@@ -87,14 +92,21 @@ Public Class frmScan
         'If a login prompt was returned
         If InStr(UCase(lokbuffer), "SERVERCOM", CompareMethod.Binary) Then
 
-            Req = WinSock.RemoteEP.Address.GetAddressBytes
+            Req = PingSock.RemoteEP.Address.GetAddressBytes
             Dim cfg As New C_Config
             cfg.IP = Req(0).ToString + "." + Req(1).ToString + "." + Req(2).ToString + "." + Req(3).ToString
             Me.ListPort.Items.Add(Req(0).ToString + "." + Req(1).ToString + "." + Req(2).ToString + "." + Req(3).ToString)
         End If
         ' Closed whether or not the banner matched.
-        WinSock.Close()
+        PingSock.Close()
 
+    End Sub
+
+    ''' <summary>
+    ''' Sockets still waiting for a reply are closed with the dialog.
+    ''' </summary>
+    Private Sub frmScan_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        PingWinsock.ForEach(Sub(sock) sock.Close())
     End Sub
 
 End Class
