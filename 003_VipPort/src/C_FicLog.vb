@@ -40,9 +40,9 @@ Public Class C_FicLog
     End Property
 
     ''' <summary>
-    ''' hh is the 12-hour clock, so 14:05:09 is written as 02:05:09.
+    ''' HH is the 24-hour clock, so 14:05:09 is written as it is.
     ''' </summary>
-    Private _FormatH As String = "hh:mm:ss"
+    Private _FormatH As String = "HH:mm:ss"
 
     Private _Delimiter As String = " -> "
 
@@ -95,7 +95,7 @@ Public Class C_FicLog
             Sr = New StreamWriter(Fs)
 
             If Fs.CanWrite Then
-                ' With the default separator, {"a", "b"} gives "02:05:09 -> a, b" followed by
+                ' With the default separator, {"a", "b"} gives "14:05:09 -> a, b" followed by
                 ' NewLine.
                 Sr.Write(Now.ToString(_FormatH) & _Delimiter & String.Join(_Separateur, Messages) & _NewLine)
                 Write = True

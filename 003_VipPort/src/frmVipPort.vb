@@ -224,6 +224,8 @@ Public Class frmVipPort
 
         Dim CleanAxComm As AxVSPortLib.AxVSPortAx = DirectCast(sender, AxVSPortLib.AxVSPortAx)
 
+        ' While the server has suspended the flow, the bytes stay queued in the virtual port.
+        If VipPortGlobal.mvarbSuspend Then Exit Sub
         ReDim VipPortGlobal.VSPBuffIn(e.count - 1)
         VipPortGlobal.VSPBuffIn = CleanAxComm.ReadArray(e.count)
         Vsp2winsock()
@@ -368,7 +370,8 @@ Public Class frmVipPort
                     End If
                 Next
 
-                WinSock.Send(VipPortGlobal.VSPBuffOut)
+                ' A chunk of XON/XOFF kept local adds no byte, and then nothing is sent.
+                If VipPortGlobal.CptVSPBuffOut > 0 Then WinSock.Send(VipPortGlobal.VSPBuffOut)
                 ' Only the count is reset. The next ReDim Preserve resizes the buffer, so stale
                 ' bytes are not sent again.
                 VipPortGlobal.CptVSPBuffOut = 0
@@ -458,6 +461,9 @@ Public Class frmVipPort
                                             TabSend(2) = CByte(AscW("s"))
                                             SendDataBuf(TabSend)
                                             VipPortGlobal.mvarbCommand = False
+                                        Case Is < 250
+                                            ' Any other one-byte command (NOP, GA, ...) is done.
+                                            VipPortGlobal.mvarbCommand = False
                                     End Select
 
                                 Case 1
@@ -509,6 +515,9 @@ Public Class frmVipPort
                                                     SendControl(252, TabDataRec(I))
                                             End Select
                                             VipPortGlobal.mvarbCommand = False
+                                        Case 252, 254
+                                            ' WONT, DONT
+                                            VipPortGlobal.mvarbCommand = False
                                     End Select
 
                                 Case 2
@@ -523,7 +532,12 @@ Public Class frmVipPort
                                             Case CodeOperation.E_FLOW_CONTROL_RESUME
                                                 VipPortGlobal.mvarbSuspend = False
                                                 VipPortGlobal.mvarbCommand = False
-                                                Vsp2winsock()
+                                                ' What the COM application wrote meanwhile is
+                                                ' still queued in the virtual port.
+                                                If AxVSPortAx1.InCount > 0 Then
+                                                    VipPortGlobal.VSPBuffIn = AxVSPortAx1.ReadArray(AxVSPortAx1.InCount)
+                                                    Vsp2winsock()
+                                                End If
                                         End Select
                                     End If
                                 Case 3

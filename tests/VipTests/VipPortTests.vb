@@ -201,6 +201,14 @@ Public Class VipPortTests
         Same("x" & ChrW(255) & "y", ReadUntil(app, "y"), "doubled 255 from the server is one byte")
         Send(app, "a" & ChrW(255) & "b")
         Same("a" & Bytes(255, 255) & "b", ReadUntil(server, "b"), "255 to the server is doubled")
+        Send(server, Bytes(255, 252, 1) & "v" & Bytes(255, 254, 3) & "w" & Bytes(255, 241) & "z")
+        Same("vwz", ReadUntil(app, "z"), "data after WONT, DONT and NOP")
+        Send(server, Bytes(255, 250, 44, 108, 255, 240))
+        ReadUntil(server, Nothing, 200)
+        Send(app, "s")
+        Same("", ReadUntil(server, Nothing, 300), "held while the server suspends")
+        Send(server, Bytes(255, 250, 44, 109, 255, 240))
+        Same("s", ReadUntil(server, Nothing, 500), "sent once on resume")
         ' Bit 0/1/3 flag a change of CTS/DSR/DCD, bits 4/5/7 their levels; bit 6 is RING.
         Send(server, Bytes(255, 250, 44, 107, &H31, 255, 240))
         Check(WaitFor(Function() Ax().CTS), "CTS on")
@@ -235,6 +243,10 @@ Public Class VipPortTests
         Next
         Ax().ChangeHandflow(0, &H3)
         Same("", ReadUntil(server, Nothing, 300), "no change, nothing sent")
+        Send(app, "a")
+        ReadUntil(server, "a", 1000)
+        Send(app, ChrW(19))
+        Same("", ReadUntil(server, Nothing, 300), "XOFF with XON/XOFF flow stays local")
         Form.Close()
     End Sub
 
