@@ -80,6 +80,7 @@ Public Class StartVipApp
             If Not IsNothing(regKey.GetValue("Type")) Then
                 regKey.SetValue("Type", (CInt(regKey.GetValue("Type")) Or 256))
             End If
+            regKey.Close()
         End If
         Dim AppTarget As Process()
         Dim ProcTarget As Process
@@ -89,9 +90,10 @@ Public Class StartVipApp
 
             ' CloseMainWindow returns False when the process has no main window to ask. The
             ' process is then killed, and a failed kill, such as on a process that already exited,
-            ' is ignored. Close only releases the handle.
+            ' is ignored. A closing copy is given two seconds to end; Close only releases the
+            ' handle.
             If ProcTarget.CloseMainWindow() Then
-                System.Threading.Thread.Sleep(100)
+                ProcTarget.WaitForExit(2000)
                 ProcTarget.Close()
             Else
                 Try
@@ -121,10 +123,13 @@ Public Class StartVipApp
 
     Protected Overloads Overrides Sub OnStop()
         ' Add your service's shutdown code here.
-        Processus.CloseMainWindow()
         ' This gives the copy started in OnStart two seconds to close. Copies started elsewhere
-        ' stay open.
-        Threading.Thread.Sleep(2000)
+        ' stay open. When the start failed there is no copy, and nothing to wait for.
+        Try
+            Processus.CloseMainWindow()
+            Threading.Thread.Sleep(2000)
+        Catch
+        End Try
         Processus.Close()
     End Sub
 

@@ -29,6 +29,14 @@ Public Class VipServiceTests
             Check(WaitFor(Function() Listens(954), 15000), "VipApp started from the service's folder")
             service.StopService()
             Check(WaitFor(Function() Not Listens(954), 10000), "stopping closes it")
+            IO.File.Move(IO.Path.Combine(Folder, "VipApp.exe"), IO.Path.Combine(Folder, "VipApp.off"))
+            Try
+                service = New Service
+                service.StartService()
+                service.StopService()
+            Finally
+                IO.File.Move(IO.Path.Combine(Folder, "VipApp.off"), IO.Path.Combine(Folder, "VipApp.exe"))
+            End Try
         Finally
             Registry.LocalMachine.DeleteSubKeyTree(KeyName)
         End Try
