@@ -63,8 +63,8 @@ Public Class C_MsgIpc
     End Enum
 
     Public Sub EnregEvent(ByVal C As String, ByVal P As String, ByVal A As String)
-        ' 0 is NP_SET_STATE, and the text is the three fields joined by commas.
-        Me.InterPDataSend(0, C & "," & P & "," & A)
+        ' The text is the three fields joined by commas.
+        Me.InterPDataSend(MsgCommand.NP_SET_STATE, C & "," & P & "," & A)
     End Sub
 
     Public Sub InterPDataSend(ByVal Cmd As Integer, ByVal Texte As String)

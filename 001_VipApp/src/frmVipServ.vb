@@ -12,8 +12,8 @@ Imports System.Diagnostics
 ''' </summary>
 Public Class frmVipServ
 
-    Public Const NumPortServicePortIpc As Integer = 955 '
-    Public Const NumPortServiceClientIpc As Integer = 954 '
+    Public Const NumPortServicePortIpc As Integer = 955
+    Public Const NumPortServiceClientIpc As Integer = 954
 
     Dim VipConfig As C_Configs
     Dim LesProcessus As New ArrayList
@@ -318,9 +318,9 @@ Public Class frmVipServ
     Private Sub TraiteMessage(ByVal Message As String)
 
         LastMessage = Message
-        Dim LongDataHeader As Integer
+        Dim Code As Integer
         Dim MesData As String
-        LongDataHeader = CType(Message.Substring(4, 2), Integer)
+        Code = CType(Message.Substring(4, 2), Integer)
 
         If Message.Length - 6 > 0 Then
             MesData = Message.Substring(6, Len(Message) - 6)
@@ -328,13 +328,13 @@ Public Class frmVipServ
             MesData = ""
         End If
 
-        TraiteIPC(LongDataHeader, MesData)
+        TraiteIPC(Code, MesData)
 
     End Sub
 
-    Private Sub TraiteIPC(ByVal LongData As Integer, ByVal sData As String)
+    Private Sub TraiteIPC(ByVal Code As Integer, ByVal sData As String)
 
-        Select Case LongData
+        Select Case Code
 
             Case C_MsgIpc.MsgCommand.NP_CLIENT_ON
                 bClientOn = True
