@@ -8,9 +8,9 @@ Public Class C_MsgIpc
     '' l'enreg envoie la commande pour enregistrer l'event sur le port passé en argument
     '' et le client sera appelé
     Public Sub EnregEvent(ByVal C As String, ByVal P As String, ByVal A As String)
-        ' Sends command code 0 with the three values joined by commas, so a comma inside a value
+        ' Sends NP_SET_STATE with the three values joined by commas, so a comma inside a value
         ' adds a field.
-        Me.InterPDataSend(0, C + "," + P + "," + A)
+        Me.InterPDataSend(MsgCommand.NP_SET_STATE, C + "," + P + "," + A)
     End Sub
 
     '' Envoi d'un message au service

@@ -47,7 +47,7 @@ Partial Friend Class frmSaisie
 	End Property
 
 
-	Private Sub Check1_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Chk_bLogin.CheckStateChanged
+	Private Sub Chk_bLogin_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Chk_bLogin.CheckStateChanged
 		If Chk_bLogin.CheckState = System.Windows.Forms.CheckState.Checked Then
 			Txt_Login.Enabled = True
 			Txt_Password.Enabled = True

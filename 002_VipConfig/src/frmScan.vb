@@ -18,8 +18,6 @@ Public Class frmScan
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         Dim sIP As String
-        Dim sIPd As String
-        Dim sIPf As String
         Dim IntLoop As Decimal
 
         '' On fait une boucle qui va essayer de faire un PING sur chaque adresse
@@ -32,8 +30,6 @@ Public Class frmScan
         If Nup_E1.Value >= Nup_S1.Value Then
 
             sIP = Nup_S4.Value.ToString + "." + Nup_S3.Value.ToString + "." + Nup_S2.Value.ToString
-            sIPd = sIP + "." + Nup_S1.Value.ToString
-            sIPf = sIP + "." + Nup_E1.Value.ToString
 
             For IntLoop = Nup_S1.Value To Nup_E1.Value
 
@@ -67,7 +63,7 @@ Public Class frmScan
         Dim data As String
         Dim buffer As Byte()
         Dim timeOut As Integer
-        Dim ypresent As Boolean = False
+        Dim bPresent As Boolean = False
 
 
         options.DontFragment = True
@@ -78,24 +74,22 @@ Public Class frmScan
         pingSender.Dispose()
 
         If reply.Status = System.Net.NetworkInformation.IPStatus.Success Then
-            ypresent = True
+            bPresent = True
         End If
-        Ping = ypresent
+        Ping = bPresent
     End Function
 
     Private Sub WinSock_DataArrival(ByVal sender As Object, ByVal data() As Byte)
         Dim PingSock As C_ASyncSocket = CType(sender, C_ASyncSocket)
-        Dim Req() As Byte = New Byte(3) {}
+        Dim Octets() As Byte
         ' Decoded with the system default code page and upper-cased, so the banner match ignores
         ' case.
-        Dim lokbuffer As String = System.Text.Encoding.Default.GetString(data)
+        Dim banner As String = System.Text.Encoding.Default.GetString(data)
         'If a login prompt was returned
-        If InStr(UCase(lokbuffer), "SERVERCOM", CompareMethod.Binary) Then
+        If InStr(UCase(banner), "SERVERCOM", CompareMethod.Binary) Then
 
-            Req = PingSock.RemoteEP.Address.GetAddressBytes
-            Dim cfg As New C_Config
-            cfg.IP = Req(0).ToString + "." + Req(1).ToString + "." + Req(2).ToString + "." + Req(3).ToString
-            Me.ListPort.Items.Add(Req(0).ToString + "." + Req(1).ToString + "." + Req(2).ToString + "." + Req(3).ToString)
+            Octets = PingSock.RemoteEP.Address.GetAddressBytes
+            Me.ListPort.Items.Add(Octets(0).ToString + "." + Octets(1).ToString + "." + Octets(2).ToString + "." + Octets(3).ToString)
         End If
         ' Closed whether or not the banner matched.
         PingSock.Close()
