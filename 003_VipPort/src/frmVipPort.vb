@@ -40,7 +40,7 @@ Public Class frmVipPort
 
     Private MsgIpc As C_MsgIpc
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmVipPort_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Me.Text = "VipPort n°" & VipPort.Config.Index.ToString & " : " & VipPort.Config.Name
         Lbl_Index.Text = "N° " & VipPort.Index.ToString
@@ -62,7 +62,7 @@ Public Class frmVipPort
 
     End Sub
 
-    Private Sub VipPort_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmVipPort_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Sockets are disconnected only when connected. The virtual port is deleted when it
         ' exists.
@@ -113,7 +113,7 @@ Public Class frmVipPort
 
 #Region " AxVSPort1 Event "
 
-    Private Sub AxVSPort1_OnOpenClose(ByVal sender As Object, ByVal e As AxVSPortLib._IVSPortAxEvents_OnOpenCloseEvent) Handles AxVSPortAx1.OnOpenClose
+    Private Sub AxVSPortAx1_OnOpenClose(ByVal sender As Object, ByVal e As AxVSPortLib._IVSPortAxEvents_OnOpenCloseEvent) Handles AxVSPortAx1.OnOpenClose
 
         If e.opened Then
 
@@ -175,12 +175,12 @@ Public Class frmVipPort
             AxVSPortAx1.SetDSR(VipPort.Config.ForceDSR)
             AxVSPortAx1.SetRING(VipPort.Config.ForceRING)
 
-            CEnregEvent(CStr(1), CStr(VipPort.Config.Index), "1")
-            CEnregEvent(CStr(15), CStr(VipPort.Config.Index), "0")
-            CEnregEvent(CStr(9), CStr(VipPort.Config.Index), IIf(VipPort.Dsr = True, "1", "0"))
-            CEnregEvent(CStr(10), CStr(VipPort.Config.Index), IIf(VipPort.Cts = True, "1", "0"))
-            CEnregEvent(CStr(8), CStr(VipPort.Config.Index), IIf(VipPort.Dcd = True, "1", "0"))
-            CEnregEvent(CStr(11), CStr(VipPort.Config.Index), IIf(VipPort.Ring = True, "1", "0"))
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_PORTSTATE), CStr(VipPort.Config.Index), "1")
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_CONNECTING), CStr(VipPort.Config.Index), "0")
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DSR), CStr(VipPort.Config.Index), IIf(VipPort.Dsr = True, "1", "0"))
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_CTS), CStr(VipPort.Config.Index), IIf(VipPort.Cts = True, "1", "0"))
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DCD), CStr(VipPort.Config.Index), IIf(VipPort.Dcd = True, "1", "0"))
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_RING), CStr(VipPort.Config.Index), IIf(VipPort.Ring = True, "1", "0"))
         Else
 
             VipPort.Opened = False
@@ -213,8 +213,8 @@ Public Class frmVipPort
                 End If
             End If
 
-            CEnregEvent(CStr(0), CStr(VipPort.Config.Index), "0")
-            CEnregEvent(CStr(1), CStr(VipPort.Config.Index), "0")
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_SOCKETSTATE), CStr(VipPort.Config.Index), "0")
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_PORTSTATE), CStr(VipPort.Config.Index), "0")
 
         End If
 
@@ -222,12 +222,11 @@ Public Class frmVipPort
 
     Private Sub AxVSPortAx1_OnRxChar(ByVal sender As Object, ByVal e As AxVSPortLib._IVSPortAxEvents_OnRxCharEvent) Handles AxVSPortAx1.OnRxChar
 
-        Dim CleanAxComm As AxVSPortLib.AxVSPortAx = DirectCast(sender, AxVSPortLib.AxVSPortAx)
+        Dim AxComm As AxVSPortLib.AxVSPortAx = DirectCast(sender, AxVSPortLib.AxVSPortAx)
 
         ' While the server has suspended the flow, the bytes stay queued in the virtual port.
         If VipPortGlobal.mvarbSuspend Then Exit Sub
-        ReDim VipPortGlobal.VSPBuffIn(e.count - 1)
-        VipPortGlobal.VSPBuffIn = CleanAxComm.ReadArray(e.count)
+        VipPortGlobal.VSPBuffIn = AxComm.ReadArray(e.count)
         Vsp2winsock()
 
     End Sub
@@ -275,11 +274,11 @@ Public Class frmVipPort
         ' follows the banner check.
         If VipPort.Config.Protocol = 0 Then
             VipPortGlobal.mvarSendSocketOk = True
-            CEnregEvent(CStr(0), CStr(VipPort.Config.Index), "1")
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_SOCKETSTATE), CStr(VipPort.Config.Index), "1")
         Else
             If VipPortGlobal.mvarVerif Then
                 VipPortGlobal.mvarSendSocketOk = True
-                CEnregEvent(CStr(0), CStr(VipPort.Config.Index), "1")
+                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_SOCKETSTATE), CStr(VipPort.Config.Index), "1")
             End If
         End If
         ' Bytes the COM application wrote before the connection came up are forwarded now.
@@ -301,7 +300,7 @@ Public Class frmVipPort
             VipPortGlobal.mvarbPortControl = False
             VipPortGlobal.mvarSignature = ""
 
-            CEnregEvent(CStr(0), CStr(VipPort.Config.Index), "0")
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_SOCKETSTATE), CStr(VipPort.Config.Index), "0")
         End If
 
     End Sub
@@ -323,8 +322,6 @@ Public Class frmVipPort
 #Region " Procedure VSP Gestion  Tcp <-> Com "
 
     Private Sub Vsp2winsock()
-
-        Dim u8 As New System.Text.UTF8Encoding()
 
         If WinSock Is Nothing Then
             Exit Sub
@@ -379,7 +376,7 @@ Public Class frmVipPort
                 ' Modes other than 0 carry raw bytes with no Telnet escaping.
                 WinSock.Send(VipPortGlobal.VSPBuffIn)
             End If
-            CEnregEvent(CStr(24), CStr(VipPort.Config.Index), "1")
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_TX), CStr(VipPort.Config.Index), "1")
 
         End If
 
@@ -448,7 +445,7 @@ Public Class frmVipPort
                                                 Else
                                                     ' Event 20 reports a signature error, and the
                                                     ' session ends because the server failed the check.
-                                                    CEnregEvent(CStr(20), CStr(VipPort.Config.Index), "")
+                                                    CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_SERVERNOTSUPPORTED), CStr(VipPort.Config.Index), "")
                                                     VipPortGlobal.mvarbPortControl = False
                                                     WinSock.Disconnect()
                                                 End If
@@ -562,26 +559,26 @@ Public Class frmVipPort
                                                     VipPort.bCts = True
                                                     VipPort.Cts = IIf((TabDataRec(I) And 16) = 16, True, False)
                                                     AxVSPortAx1.SetCTS(VipPort.Cts)
-                                                    CEnregEvent(CStr(10), CStr(VipPort.Config.Index), IIf(VipPort.Cts = True, "1", "0"))
+                                                    CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_CTS), CStr(VipPort.Config.Index), IIf(VipPort.Cts = True, "1", "0"))
                                                 End If
                                                 If (TabDataRec(I) And 2) = 2 Then
                                                     VipPort.bDsr = True
                                                     VipPort.Dsr = IIf((TabDataRec(I) And 32) = 32, True, False)
                                                     AxVSPortAx1.SetDSR(VipPort.Dsr)
-                                                    CEnregEvent(CStr(9), CStr(VipPort.Config.Index), IIf(VipPort.Dsr = True, "1", "0"))
+                                                    CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DSR), CStr(VipPort.Config.Index), IIf(VipPort.Dsr = True, "1", "0"))
                                                 End If
                                                 VipPort.bRing = True
                                                 VipPort.Ring = IIf((TabDataRec(I) And 64) = 64, True, False)
                                                 AxVSPortAx1.SetRING(VipPort.Ring)
-                                                CEnregEvent(CStr(11), CStr(VipPort.Config.Index), IIf(VipPort.Ring = True, "1", "0"))
+                                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_RING), CStr(VipPort.Config.Index), IIf(VipPort.Ring = True, "1", "0"))
 
                                                 If (TabDataRec(I) And 8) = 8 Then
                                                     VipPort.bDcd = True
                                                     VipPort.Dcd = IIf((TabDataRec(I) And 128) = 128, True, False)
                                                     AxVSPortAx1.SetDCD(VipPort.Dcd)
-                                                    CEnregEvent(CStr(8), CStr(VipPort.Config.Index), IIf(VipPort.Dcd = True, "1", "0"))
+                                                    CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DCD), CStr(VipPort.Config.Index), IIf(VipPort.Dcd = True, "1", "0"))
                                                 End If
-                                                CEnregEvent(CStr(19), CStr(VipPort.Config.Index), Hex(TabDataRec(I)))
+                                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_MODEMSTATE), CStr(VipPort.Config.Index), Hex(TabDataRec(I)))
                                         End Select
                                     End If
                                 Case Else
@@ -617,7 +614,7 @@ Public Class frmVipPort
                 ' After verification, bytes pass straight to the virtual port with no Telnet
                 ' parsing.
                 If AxVSPortAx1.IsOpened And (dwLongData > 0) Then
-                    CEnregEvent(CStr(25), CStr(VipPort.Config.Index), "1")
+                    CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_RX), CStr(VipPort.Config.Index), "1")
                     AxVSPortAx1.WriteArray(TabDataRec)
                 End If
             End If
@@ -636,7 +633,7 @@ Public Class frmVipPort
         ' Data is delivered only after the session is verified and while nothing blocks input.
         ' Otherwise bytes stay queued in BufSock2Vsp.
         If AxVSPortAx1.IsOpened And (VipPortGlobal.CptBufSock2Vsp > 0) And (VipPortGlobal.mvarBlockIn = False) And VipPortGlobal.mvarVerif Then
-            CEnregEvent(CStr(25), CStr(VipPort.Config.Index), "1")
+            CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_RX), CStr(VipPort.Config.Index), "1")
             AxVSPortAx1.WriteArray(VipPortGlobal.BufSock2Vsp)
             VipPortGlobal.CptBufSock2Vsp = 0
         End If
@@ -646,7 +643,6 @@ Public Class frmVipPort
     Friend Sub SendControl(ByVal Cmd As Integer, ByVal Opt As Byte)
 
         Dim tab(2) As Byte
-        Dim u8 As New System.Text.UTF8Encoding()
 
         ' Telnet replies are sent only while the server has not suspended the flow and the last
         ' send has completed.
@@ -730,7 +726,7 @@ Public Class frmVipPort
                         Tab(9) = 240
                         SendDataBuf(Tab)
                         VipPort.bBaudRate = False
-                        CEnregEvent(CStr(2), CStr(VipPort.Config.Index), VipPort.BaudRate)
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_BAUDRATE), CStr(VipPort.Config.Index), VipPort.BaudRate)
                     End If
                 Case VipPortGlobal.TypePortControl.TYPE_DATASIZE
                     'Taille des donnees
@@ -747,7 +743,7 @@ Public Class frmVipPort
                         Tab(6) = 240
                         SendDataBuf(Tab)
                         VipPort.bWordLength = False
-                        CEnregEvent(CStr(3), CStr(VipPort.Config.Index), VipPort.WordLength)
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DATA), CStr(VipPort.Config.Index), VipPort.WordLength)
                     End If
 
                 Case VipPortGlobal.TypePortControl.TYPE_PARITY
@@ -767,7 +763,7 @@ Public Class frmVipPort
                         Tab(6) = 240
                         SendDataBuf(Tab)
                         VipPort.bParity = False
-                        CEnregEvent(CStr(4), CStr(VipPort.Config.Index), VipPort.Parity)
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_PARITY), CStr(VipPort.Config.Index), VipPort.Parity)
                     End If
 
                 Case VipPortGlobal.TypePortControl.TYPE_STOPBITS
@@ -781,11 +777,11 @@ Public Class frmVipPort
 
                         ' Stop bit index 0/1/2 (one, one and a half, two) goes out as 1/3/2.
                         Select Case VipPort.StopBits
-                            Case 0
+                            Case [Stop].Un
                                 Tab(4) = 1
-                            Case 1
+                            Case [Stop].UnEtDemi
                                 Tab(4) = 3
-                            Case 2
+                            Case [Stop].Deux
                                 Tab(4) = 2
                         End Select
 
@@ -793,7 +789,7 @@ Public Class frmVipPort
                         Tab(6) = 240
                         SendDataBuf(Tab)
                         VipPort.bStopBits = False
-                        CEnregEvent(CStr(5), CStr(VipPort.Config.Index), VipPort.StopBits)
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_STOP), CStr(VipPort.Config.Index), VipPort.StopBits)
                     End If
                 Case VipPortGlobal.TypePortControl.TYPE_FORMAT
                     'format
@@ -823,11 +819,11 @@ Public Class frmVipPort
                         Tab(17) = 4
 
                         Select Case VipPort.StopBits
-                            Case 0
+                            Case [Stop].Un
                                 Tab(18) = 1
-                            Case 1
+                            Case [Stop].UnEtDemi
                                 Tab(18) = 3
-                            Case 2
+                            Case [Stop].Deux
                                 Tab(18) = 2
                         End Select
                         Tab(19) = 255
@@ -838,9 +834,9 @@ Public Class frmVipPort
                         VipPort.bWordLength = False
                         VipPort.bParity = False
                         VipPort.bStopBits = False
-                        CEnregEvent(CStr(3), CStr(VipPort.Config.Index), VipPort.WordLength)
-                        CEnregEvent(CStr(4), CStr(VipPort.Config.Index), VipPort.Parity)
-                        CEnregEvent(CStr(5), CStr(VipPort.Config.Index), VipPort.StopBits)
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DATA), CStr(VipPort.Config.Index), VipPort.WordLength)
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_PARITY), CStr(VipPort.Config.Index), VipPort.Parity)
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_STOP), CStr(VipPort.Config.Index), VipPort.StopBits)
                     End If
                 Case VipPortGlobal.TypePortControl.TYPE_DTR
                     'control DTR
@@ -861,7 +857,7 @@ Public Class frmVipPort
                             Tab(6) = 240
                             SendDataBuf(Tab)
                         End If
-                        CEnregEvent(CStr(6), CStr(VipPort.Config.Index), IIf(VipPort.Dtr = True, "1", "0"))
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DTR), CStr(VipPort.Config.Index), IIf(VipPort.Dtr = True, "1", "0"))
                     End If
                 Case VipPortGlobal.TypePortControl.TYPE_RTS
                     'control RTS
@@ -882,7 +878,7 @@ Public Class frmVipPort
                             Tab(6) = 240
                             SendDataBuf(Tab)
                         End If
-                        CEnregEvent(CStr(7), CStr(VipPort.Config.Index), IIf(VipPort.Rts = True, "1", "0"))
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_RTS), CStr(VipPort.Config.Index), IIf(VipPort.Rts = True, "1", "0"))
                     End If
                 ' DSR, DCD, CTS and RING are inputs from the server, so these cases only report
                 ' the current level to the supervising application.
@@ -890,25 +886,25 @@ Public Class frmVipPort
                     'DSR
                     If VipPort.bDsr = True Then
                         VipPort.bDsr = False
-                        CEnregEvent(CStr(9), CStr(VipPort.Config.Index), IIf(VipPort.Dsr = True, "1", "0"))
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DSR), CStr(VipPort.Config.Index), IIf(VipPort.Dsr = True, "1", "0"))
                     End If
                 Case VipPortGlobal.TypePortControl.TYPE_DCD
                     'DCD
                     If VipPort.bDcd = True Then
                         VipPort.bDcd = False
-                        CEnregEvent(CStr(8), CStr(VipPort.Config.Index), IIf(VipPort.Dcd = True, "1", "0"))
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_DCD), CStr(VipPort.Config.Index), IIf(VipPort.Dcd = True, "1", "0"))
                     End If
                 Case VipPortGlobal.TypePortControl.TYPE_CTS
                     'CTS
                     If VipPort.bCts = True Then
                         VipPort.bCts = False
-                        CEnregEvent(CStr(10), CStr(VipPort.Config.Index), IIf(VipPort.Cts = True, "1", "0"))
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_CTS), CStr(VipPort.Config.Index), IIf(VipPort.Cts = True, "1", "0"))
                     End If
                 Case VipPortGlobal.TypePortControl.TYPE_RING
                     'RING
                     If VipPort.bRing = True Then
                         VipPort.bRing = False
-                        CEnregEvent(CStr(11), CStr(VipPort.Config.Index), IIf(VipPort.Ring = True, "1", "0"))
+                        CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_RING), CStr(VipPort.Config.Index), IIf(VipPort.Ring = True, "1", "0"))
                     End If
                 Case VipPortGlobal.TypePortControl.TYPE_HANDSHAKE
                     'Handshake reseau
@@ -927,15 +923,15 @@ Public Class frmVipPort
                         VipPort.bHandshake = False
                         Select Case VipPort.Handshake
                             Case 2
-                                CEnregEvent(CStr(12), CStr(VipPort.Config.Index), "1")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_FC), CStr(VipPort.Config.Index), "1")
                             Case 3
-                                CEnregEvent(CStr(12), CStr(VipPort.Config.Index), "2")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_FC), CStr(VipPort.Config.Index), "2")
                             Case 19
-                                CEnregEvent(CStr(12), CStr(VipPort.Config.Index), "3")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_FC), CStr(VipPort.Config.Index), "3")
                             Case 17
-                                CEnregEvent(CStr(12), CStr(VipPort.Config.Index), "4")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_FC), CStr(VipPort.Config.Index), "4")
                             Case 1
-                                CEnregEvent(CStr(12), CStr(VipPort.Config.Index), "5")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_FC), CStr(VipPort.Config.Index), "5")
                         End Select
                     End If
 
@@ -957,13 +953,13 @@ Public Class frmVipPort
 
                         Select Case VipPort.HandshakeIn
                             Case 15
-                                CEnregEvent(CStr(13), CStr(VipPort.Config.Index), "1")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_IFC), CStr(VipPort.Config.Index), "1")
                             Case 16
-                                CEnregEvent(CStr(13), CStr(VipPort.Config.Index), "2")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_IFC), CStr(VipPort.Config.Index), "2")
                             Case 18
-                                CEnregEvent(CStr(13), CStr(VipPort.Config.Index), "3")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_IFC), CStr(VipPort.Config.Index), "3")
                             Case 14
-                                CEnregEvent(CStr(13), CStr(VipPort.Config.Index), "4")
+                                CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_IFC), CStr(VipPort.Config.Index), "4")
                         End Select
 
                     End If
@@ -992,7 +988,7 @@ Public Class frmVipPort
                     End If
 
                     SendDataBuf(Tab)
-                    CEnregEvent(CStr(21), CStr(VipPort.Config.Index), Hex(VipPort.Config.ModemStateMask))
+                    CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_MODEMSTATE_MASK), CStr(VipPort.Config.Index), Hex(VipPort.Config.ModemStateMask))
                 Case VipPortGlobal.TypePortControl.TYPE_LINESTATE_MASK
                     If VipPort.Config.LineStateMask = &HFF Then
                         ReDim Tab(7)
@@ -1014,7 +1010,7 @@ Public Class frmVipPort
                         Tab(6) = 240
                     End If
                     SendDataBuf(Tab)
-                    CEnregEvent(CStr(22), CStr(VipPort.Config.Index), Hex(VipPort.Config.LineStateMask))
+                    CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_LINESTATE_MASK), CStr(VipPort.Config.Index), Hex(VipPort.Config.LineStateMask))
                 Case VipPortGlobal.TypePortControl.TYPE_PURGE_DATA
                     ReDim Tab(6)
                     Tab(0) = 255
@@ -1028,7 +1024,7 @@ Public Class frmVipPort
                     Tab(5) = 255
                     Tab(6) = 240
                     SendDataBuf(Tab)
-                    CEnregEvent(CStr(14), CStr(VipPort.Config.Index), "0")
+                    CEnregEvent(CStr(C_MsgIpc.MsgEtat.NP_SET_PURGEDATA), CStr(VipPort.Config.Index), "0")
             End Select
         End If
 
@@ -1101,7 +1097,7 @@ Public Class frmVipPort
 
         ' The raw inbound value is kept. ChangeDTR and ChangeRTS test HandshakeIn against 18 and
         ' 16 even when it is not sent.
-        Dim dwHandshakeInTemp As Integer = dwHandshakeIn
+        Dim dwHandshakeInRaw As Integer = dwHandshakeIn
 
         ' These pairs (1/14, 2/15, 3/16, 19/18) are the same mode in both directions. Making them
         ' equal routes them below to the branch that sends only the outbound setting.
@@ -1123,7 +1119,7 @@ Public Class frmVipPort
         If VipPortGlobal.mvarbInit = True Then
             If dwHandshake = dwHandshakeIn Then
                 VipPort.Handshake = dwHandshake
-                VipPort.HandshakeIn = dwHandshakeInTemp    ' Bypass Handshake (None)
+                VipPort.HandshakeIn = dwHandshakeInRaw    ' Bypass Handshake (None)
                 VipPort.bHandshake = True
                 VipPort.bHandshakeIn = False
             Else
@@ -1139,12 +1135,12 @@ Public Class frmVipPort
             If (dwHandshake = dwHandshakeIn) Then
                 If VipPort.Handshake <> dwHandshake Then
                     VipPort.Handshake = dwHandshake
-                    VipPort.HandshakeIn = dwHandshakeInTemp    ' Bypass Handshake (None)
+                    VipPort.HandshakeIn = dwHandshakeInRaw    ' Bypass Handshake (None)
                     VipPort.bHandshake = True
                     VipPort.bHandshakeIn = False
                     SendControlPort(VipPortGlobal.TypePortControl.TYPE_HANDSHAKE)
-                ElseIf VipPort.HandshakeIn <> dwHandshakeInTemp Then
-                    VipPort.HandshakeIn = dwHandshakeInTemp
+                ElseIf VipPort.HandshakeIn <> dwHandshakeInRaw Then
+                    VipPort.HandshakeIn = dwHandshakeInRaw
                     VipPort.bHandshake = False
                     VipPort.bHandshakeIn = True
                     SendControlPort(VipPortGlobal.TypePortControl.TYPE_HANDSHAKE_IN)
@@ -1202,7 +1198,7 @@ Public Class frmVipPort
         '25 = taffic entrant COM
         '22= SetLineStateMask
 
-        If C = 25 Then
+        If C = C_MsgIpc.MsgEtat.NP_SET_RX Then
 
             ' Traffic events (25 inbound, 24 outbound) go out at most once per timer period, 200
             ' ms for inbound and 250 ms for outbound. Every other event is always sent.
@@ -1210,17 +1206,17 @@ Public Class frmVipPort
                 bRx = True
                 ' Event frames are text of the form "code,port index,value", sent with IPC command
                 ' 0.
-                InterPDataSend(0, C & "," & P & "," & a)
+                InterPDataSend(C_MsgIpc.MsgCommand.NP_SET_STATE, C & "," & P & "," & a)
                 Timer1.Start()
             End If
-        ElseIf C = 24 Then
+        ElseIf C = C_MsgIpc.MsgEtat.NP_SET_TX Then
             If bTx = False Then
                 bTx = True
-                InterPDataSend(0, C & "," & P & "," & a)
+                InterPDataSend(C_MsgIpc.MsgCommand.NP_SET_STATE, C & "," & P & "," & a)
                 Timer2.Start()
             End If
         Else
-            InterPDataSend(0, C & "," & P & "," & a)
+            InterPDataSend(C_MsgIpc.MsgCommand.NP_SET_STATE, C & "," & P & "," & a)
         End If
 
     End Sub
@@ -1257,13 +1253,13 @@ Public Class frmVipPort
     End Sub
 
     Private Sub WinSockIpc_DataArrival(ByVal sender As Object, ByVal data() As Byte) Handles WinSockIpc.DataArrival
-        Dim Continuer As Boolean
+        Dim bStop As Boolean
         Dim StrTemp As String
 
         If data.Length > 0 Then
 
             IpcStrRecu += Encoding.Default.GetString(data)
-            Continuer = False
+            bStop = False
             Do
                 ' The frame length is read only once all 4 digits have arrived. An exact fit is
                 ' handled and the loop ends. A longer buffer is split and the loop goes round
@@ -1274,18 +1270,18 @@ Public Class frmVipPort
                         StrTemp = IpcStrRecu
                         IpcStrRecu = String.Empty
                         TraiteMessage(StrTemp)
-                        Continuer = True
+                        bStop = True
                     ElseIf IpcStrRecu.Length > Longueur Then
                         StrTemp = IpcStrRecu.Substring(0, Longueur)
                         IpcStrRecu = IpcStrRecu.Substring(Longueur, IpcStrRecu.Length - Longueur)
                         TraiteMessage(StrTemp)
                     Else
-                        Continuer = True
+                        bStop = True
                     End If
                 Else
-                    Continuer = True
+                    bStop = True
                 End If
-            Loop Until Continuer
+            Loop Until bStop
 
         End If
 
@@ -1306,16 +1302,14 @@ Public Class frmVipPort
 
     End Sub
 
-    Private Sub TraiteIPC(ByVal LongData As Integer, ByVal sData As String)
+    Private Sub TraiteIPC(ByVal Code As Integer, ByVal sData As String)
 
-        Dim Index As Integer
-        Index = LongData
-        Select Case Index
-            ' Code 1 asks for the configuration, and the reply goes back as IPC command 1.
-            Case 1
+        Select Case Code
+            ' NP_GET_CONFIG asks for the configuration, and the reply goes back with the same command.
+            Case C_MsgIpc.MsgCommand.NP_GET_CONFIG
                 'demande configuration
                 Lbl_Info.Text = "NP_GET_CONFIG reçu"
-                InterPDataSend(1, VipPort.GetStatus)
+                InterPDataSend(C_MsgIpc.MsgCommand.NP_GET_CONFIG, VipPort.GetStatus)
 
         End Select
 
