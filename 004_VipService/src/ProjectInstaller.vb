@@ -27,13 +27,13 @@ Public Class ProjectInstaller
     ''' </summary>
     Private Sub ServiceInstaller1_AfterInstall(ByVal sender As Object, ByVal e As System.Configuration.Install.InstallEventArgs) Handles ServiceInstaller1.AfterInstall
         Dim objWMIService As ManagementObject
-        Dim objWMICips As ManagementScope
+        Dim objWMIScope As ManagementScope
         Dim opConn As New ConnectionOptions
         Dim inParams As ManagementBaseObject
         Dim outParams As ManagementBaseObject
         opConn.Impersonation = ImpersonationLevel.Impersonate
-        objWMICips = New ManagementScope("root\CIMV2", opConn)
-        objWMICips.Connect()
+        objWMIScope = New ManagementScope("root\CIMV2", opConn)
+        objWMIScope.Connect()
 
         objWMIService = New ManagementObject("Win32_Service.Name='" & ServiceInstaller1.ServiceName & "'")
         inParams = objWMIService.GetMethodParameters("Change")
