@@ -118,7 +118,7 @@ Partial Friend Class frmSaisie
 		End If
 	End Sub
 
-	Private Sub Saisie_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+	Private Sub frmSaisie_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Dim i As Integer
 		Dim PortDejaUtilise As Boolean
 

@@ -63,52 +63,52 @@ Public Class C_FicLog
 
     Public Function Write(ByVal Message As String) As Boolean
         Dim Fs As FileStream
-        Dim Sr As StreamWriter
+        Dim Sw As StreamWriter
         Try
             ' Append creates a missing file; FileShare.ReadWrite lets other handles keep reading
             ' or writing it meanwhile.
             Fs = New FileStream(_FileName, FileMode.Append, FileAccess.Write, FileShare.ReadWrite)
-            Sr = New StreamWriter(Fs)
+            Sw = New StreamWriter(Fs)
 
             If Fs.CanWrite Then
-                Sr.Write(Now.ToString(_FormatH) & _Delimiter & Message & _NewLine)
+                Sw.Write(Now.ToString(_FormatH) & _Delimiter & Message & _NewLine)
                 Write = True
             Else
                 Write = False
             End If
-            Sr.Close()
+            Sw.Close()
             Fs.Close()
         Catch ex As Exception
             ' Any failure returns False instead of throwing.
             Write = False
         Finally
-            Sr = Nothing
+            Sw = Nothing
             Fs = Nothing
         End Try
     End Function
 
     Public Function Write(ByVal Messages() As String) As Boolean
         Dim Fs As FileStream
-        Dim Sr As StreamWriter
+        Dim Sw As StreamWriter
         Try
             Fs = New FileStream(_FileName, FileMode.Append, FileAccess.Write, FileShare.ReadWrite)
-            Sr = New StreamWriter(Fs)
+            Sw = New StreamWriter(Fs)
 
             If Fs.CanWrite Then
                 ' With the default separator, {"a", "b"} gives "14:05:09 -> a, b" followed by
                 ' NewLine.
-                Sr.Write(Now.ToString(_FormatH) & _Delimiter & String.Join(_Separateur, Messages) & _NewLine)
+                Sw.Write(Now.ToString(_FormatH) & _Delimiter & String.Join(_Separateur, Messages) & _NewLine)
                 Write = True
             Else
                 ' Caught below, so callers only see False.
                 Throw New Exception("Impossible d'écrire dans le fichier " & FileName & " !")
             End If
-            Sr.Close()
+            Sw.Close()
             Fs.Close()
         Catch ex As Exception
             Write = False
         Finally
-            Sr = Nothing
+            Sw = Nothing
             Fs = Nothing
         End Try
     End Function
